@@ -1,0 +1,40 @@
+Imports System.Xml
+Imports System.Text
+Imports System.Net
+
+Public Module Functions
+    Public Function GetTopStories() As String
+        Dim iCount As Integer
+        Dim xnl As XmlNodeList
+        Dim req As HttpWebRequest
+        Dim resp As HttpWebResponse
+        Dim buffer() As Byte
+        Dim str As String
+        Dim xml As XmlDocument
+        Dim tstr As String = String.Empty
+
+        xml = New XmlDocument()
+        buffer = New Byte(4096) {}
+        str = String.Empty
+
+        Dim url As String = "http://rss.cnn.com/rss/cnn_topstories.rss"
+
+        req = CType(HttpWebRequest.Create(url), HttpWebRequest)
+        resp = CType(req.GetResponse(), HttpWebResponse)
+        iCount = resp.GetResponseStream().Read(buffer, 0, 4096)
+        Do While iCount > 0
+            str = str & Encoding.ASCII.GetString(buffer, 0, iCount)
+            Array.Clear(buffer, 0, 4096)
+            iCount = resp.GetResponseStream().Read(buffer, 0, 4096)
+        Loop
+
+        Dim doc As New XmlDocument
+        doc.XmlResolver = Nothing
+        doc.LoadXml(str)
+        xnl = doc.SelectNodes("/rss/channel/item")
+        For tcount As Integer = 0 To xnl.Count - 1
+            tstr = tstr & "<newline>" & xnl(tcount).SelectSingleNode("title").InnerText
+        Next
+        Return tstr
+    End Function
+End Module
