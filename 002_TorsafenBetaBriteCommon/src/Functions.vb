@@ -20,17 +20,21 @@ Public Module Functions
         Dim url As String = "http://rss.cnn.com/rss/cnn_topstories.rss"
 
         req = CType(HttpWebRequest.Create(url), HttpWebRequest)
+        Dim feed As New IO.MemoryStream
         resp = CType(req.GetResponse(), HttpWebResponse)
-        iCount = resp.GetResponseStream().Read(buffer, 0, 4096)
-        Do While iCount > 0
-            str = str & Encoding.ASCII.GetString(buffer, 0, iCount)
-            Array.Clear(buffer, 0, 4096)
+        Using resp
             iCount = resp.GetResponseStream().Read(buffer, 0, 4096)
-        Loop
+            Do While iCount > 0
+                feed.Write(buffer, 0, iCount)
+                Array.Clear(buffer, 0, 4096)
+                iCount = resp.GetResponseStream().Read(buffer, 0, 4096)
+            Loop
+        End Using
 
         Dim doc As New XmlDocument
         doc.XmlResolver = Nothing
-        doc.LoadXml(str)
+        feed.Position = 0
+        doc.Load(feed)
         xnl = doc.SelectNodes("/rss/channel/item")
         For tcount As Integer = 0 To xnl.Count - 1
             tstr = tstr & "<newline>" & xnl(tcount).SelectSingleNode("title").InnerText

@@ -24,7 +24,7 @@ Public Class Server
             GetType(RemotingContainer), _
             PATH, _
             WellKnownObjectMode.Singleton)
-        RemotingConfiguration.CustomErrorsEnabled(True)
+        If RemotingConfiguration.CustomErrorsMode <> CustomErrorsModes.On Then RemotingConfiguration.CustomErrorsMode = CustomErrorsModes.On
     End Sub
 
     Public Sub StopServer()

@@ -13,8 +13,8 @@ Public Class CommonTests
 
     <Fact>
     Public Sub TopStoriesAreTheFeedTitlesInOrder()
-        Assert.Equal("<newline>First<newline>Second",
-                     ServeFeed("<item><title>First</title></item><item><title>Second</title></item>"))
+        Assert.Equal("<newline>Café – First<newline>Second",
+                     ServeFeed("<item><title>Café – First</title></item><item><title>Second</title></item>"))
         Assert.Equal("", ServeFeed(""))
     End Sub
 
@@ -28,7 +28,7 @@ Public Class CommonTests
                     Dim reader As New IO.StreamReader(stream)
                     Do While reader.ReadLine() <> ""
                     Loop
-                    Dim body = Text.Encoding.ASCII.GetBytes(
+                    Dim body = Text.Encoding.UTF8.GetBytes(
                         "HTTP/1.0 200 OK" & vbCrLf & vbCrLf & "<rss><channel>" & items & "</channel></rss>")
                     stream.Write(body, 0, body.Length)
                 End Using
