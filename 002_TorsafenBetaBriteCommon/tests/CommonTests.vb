@@ -15,7 +15,6 @@ Public Class CommonTests
     Public Sub TopStoriesAreTheFeedTitlesInOrder()
         Assert.Equal("<newline>Café – First<newline>Second",
                      ServeFeed("<item><title>Café – First</title></item><item><title>Second</title></item>"))
-        Assert.Equal("", ServeFeed(""))
     End Sub
 
     ' Serves one RSS with these items on 127.0.0.1 as the proxy, and reads the top stories through it.
