@@ -1,5 +1,4 @@
 Imports System.Xml
-Imports System.Text
 Imports System.Net
 
 Public Module Functions
@@ -9,13 +8,9 @@ Public Module Functions
         Dim req As HttpWebRequest
         Dim resp As HttpWebResponse
         Dim buffer() As Byte
-        Dim str As String
-        Dim xml As XmlDocument
         Dim tstr As String = String.Empty
 
-        xml = New XmlDocument()
         buffer = New Byte(4096) {}
-        str = String.Empty
 
         Dim url As String = "http://rss.cnn.com/rss/cnn_topstories.rss"
 
