@@ -12,7 +12,7 @@ Public Class Client
         Me._RC = CType(Activator.GetObject( _
             GetType(RemotingContainer), _
             "tcp://" & Host & ":" & TCP_PORT & "/" & PATH), _
-            Common.RemotingContainer)
+            RemotingContainer)
     End Sub
 
     Public ReadOnly Property Sign() As Sign

@@ -8,7 +8,7 @@ Public Class RemotingContainer
         Me._Sign = New Sign(1, "00")
     End Sub
 
-    Public ReadOnly Property Sign() As Thirdparty.BetaBrite.Sign
+    Public ReadOnly Property Sign() As Sign
         Get
             Return Me._Sign
         End Get
