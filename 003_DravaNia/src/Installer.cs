@@ -23,8 +23,8 @@ namespace DravaNia
         {
             base.Install(SavedState);
             // Counters are registered only after base.Install has completed.
-            Torsafen.Mail.Common.Performance.InstallCounters();
-            Torsafen.Common.Messaging.SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Install");
+            Performance.InstallCounters();
+            SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Install");
             UpdatePreviousInstalls f = new UpdatePreviousInstalls();
             // ShowDialog blocks, so the install step does not finish until the user closes this
             // form.
@@ -35,23 +35,23 @@ namespace DravaNia
         public override void Commit(System.Collections.IDictionary SavedState)
         {
             base.Commit(SavedState);
-            Torsafen.Common.Messaging.SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Commit");
+            SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Commit");
         }
 
         // Override the 'Rollback' method.
         public override void Rollback(System.Collections.IDictionary SavedState)
         {
             base.Rollback(SavedState);
-            Torsafen.Common.Messaging.SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Rollback");
+            SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Rollback");
         }
 
         // Override the 'Uninstall' method.
         public override void Uninstall(System.Collections.IDictionary SavedState)
         {
-            Torsafen.Common.Messaging.SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Uninstall");
-            Torsafen.Mail.Common.Performance.UnInstallCounters();
+            SendMessage.SendMessage("DravaNia " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString(4), "Uninstall");
+            Performance.UnInstallCounters();
             UninstallOptions uOpt = new UninstallOptions();
-            uOpt.ApplicationPath = Torsafen.Mail.Common.Functions.GetApplicationDirectory();
+            uOpt.ApplicationPath = Functions.GetApplicationDirectory();
             uOpt.ShowDialog();
 
             // Base uninstall runs last, after the counters are removed and the folder options
